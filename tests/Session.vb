@@ -11,6 +11,8 @@ Friend Class Session
     Public ReadOnly Doc As Document
     Public ReadOnly Messages As New List(Of String)
     Public Output As String
+    ''' <summary>FILEDIA as it was each time a line of input was read.</summary>
+    Public ReadOnly FilediaAtRead As New List(Of Object)
 
     Public Sub New(drawing As String)
         Doc = Host.Open(drawing)
@@ -50,7 +52,7 @@ Friend Class Session
                 End If
             End Sub
         Dim out As New StringWriter()
-        Console.SetIn(New StringReader(input))
+        Console.SetIn(New CommandLine(input, FilediaAtRead))
         Console.SetOut(out)
         timer.Start()
         Try
@@ -67,4 +69,17 @@ Friend Class Session
         Messages.Add("dialog left open")
         dialog.Close()
     End Sub
+
+    Private Class CommandLine
+        Inherits StringReader
+        Private ReadOnly filedia As List(Of Object)
+        Public Sub New(input As String, filedia As List(Of Object))
+            MyBase.New(input)
+            Me.filedia = filedia
+        End Sub
+        Public Overrides Function ReadLine() As String
+            filedia.Add(Core.Application.GetSystemVariable("FILEDIA"))
+            Return MyBase.ReadLine()
+        End Function
+    End Class
 End Class
