@@ -19,7 +19,7 @@ Partial Public Class TimberCreationForm
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.
             Core.Application.DocumentManager.MdiActiveDocument.Editor
         Dim aucTypeValue(0) As TypedValue
-        aucTypeValue(0) = New TypedValue(DxfCode.Start, "Polyline")
+        aucTypeValue(0) = New TypedValue(DxfCode.Start, "LWPOLYLINE")
         Dim sfFilter As New SelectionFilter(aucTypeValue)
         SelectionState.DimSelectedResult = ed.SelectImplied
         Dim oSelectopts = New PromptSelectionOptions()

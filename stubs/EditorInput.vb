@@ -76,13 +76,13 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Sub SetImpliedSelection(ids As ObjectId())
             Implied = ids
         End Sub
-        ''' <summary>Takes handles separated by spaces, or "all"; keeps the entities whose type the filter's Start names.</summary>
+        ''' <summary>Takes handles separated by spaces, or "all"; keeps the entities whose DXF name (a polyline's is LWPOLYLINE, else the type name) the filter's Start names.</summary>
         Public Function GetSelection(options As PromptSelectionOptions, filter As SelectionFilter) As PromptSelectionResult
             Console.Write(options.MessageForAdding & ": ")
             Dim words = If(Console.ReadLine(), "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim types = filter.Values.Where(Function(v) v.TypeCode = DxfCode.Start).Select(Function(v) CStr(v.Value))
             Dim found = db.Objects.OfType(Of Entity)().Where(
-                Function(e) Not e.IsErased AndAlso types.Contains(e.GetType().Name, StringComparer.OrdinalIgnoreCase) AndAlso
+                Function(e) Not e.IsErased AndAlso types.Contains(If(TypeOf e Is Polyline, "LWPOLYLINE", e.GetType().Name), StringComparer.OrdinalIgnoreCase) AndAlso
                     (words.SequenceEqual({"all"}, StringComparer.OrdinalIgnoreCase) OrElse words.Contains(e.Handle.ToString())))
             Return New PromptSelectionResult(found.Select(Function(e) e.Id).ToArray())
         End Function
