@@ -112,7 +112,7 @@ Partial Public Class TimberCreationForm
                             Dim oldcUCS = ed.CurrentUserCoordinateSystem
                             ' With the identity UCS, picked points and the
                             ' TransformBy(UCS.Inverse) calls below give WCS values. The UCS is put
-                            ' back at the end of each profile.
+                            ' back at the end of each profile or when a pick is cancelled.
                             ed.CurrentUserCoordinateSystem = Matrix3d.Identity
 
                             If SelectionState.BooleanPromptAxis = True Then
@@ -134,7 +134,7 @@ Partial Public Class TimberCreationForm
                                 Dim FILEDIAvalue As Short = 0
                                 ' FILEDIA is switched off only while the two points are picked,
                                 ' and its old value is written back after the direction pick
-                                ' succeeds.
+                                ' or when either pick is cancelled.
                                 If Autodesk.AutoCAD.ApplicationServices.
                                     Core.Application.GetSystemVariable("FILEDIA") = 1 _
                                     Then
@@ -145,6 +145,9 @@ Partial Public Class TimberCreationForm
                                 Dim Prbase As PromptPointResult = ed.GetPoint("Pick base point: ")
 
                                 If Prbase.Status <> PromptStatus.OK Then
+                                    Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("FILEDIA", FILEDIAvalue)
+                                    acPoly.Unhighlight()
+                                    ed.CurrentUserCoordinateSystem = oldcUCS
                                     Exit Sub
                                 End If
 
@@ -155,6 +158,9 @@ Partial Public Class TimberCreationForm
 
                                 Dim Prctd As PromptPointResult = ed.GetPoint(Prdir)
                                 If Prctd.Status <> PromptStatus.OK Then
+                                    Autodesk.AutoCAD.ApplicationServices.Core.Application.SetSystemVariable("FILEDIA", FILEDIAvalue)
+                                    acPoly.Unhighlight()
+                                    ed.CurrentUserCoordinateSystem = oldcUCS
                                     Exit Sub
                                 End If
 
@@ -361,6 +367,10 @@ Partial Public Class TimberCreationForm
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ed.WriteMessage(ex.Message)
                 acTrans.Abort()
+            Finally
+                ' Disposing a transaction that was not committed (a cancelled pick, any other
+                ' error) aborts it.
+                acTrans.Dispose()
             End Try
         End If
 

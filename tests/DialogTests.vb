@@ -130,9 +130,15 @@ Public Class DialogTests
         Assert.Contains("View: centre (100,25), height 666.667", session.Output)
         Assert.Equal({1, 1, 0, 0, 1}, session.FilediaAtRead.Select(Function(v) CInt(v)))
 
+        ' Cancelling the second profile's direction takes back the first element and restores the UCS and FILEDIA.
         session = New Session(Drawing)
-        Assert.Empty(Elements(session.Run("ttc_CreateTimber" & vbLf & "9" & vbLf, Add, Sub(f) f.PromptAxisCheckBox.Checked = True, Ok)))
+        Dim ucs = Autodesk.AutoCAD.Geometry.Matrix3d.Displacement(New Autodesk.AutoCAD.Geometry.Vector3d(10, 0, 0))
+        session.Doc.Editor.CurrentUserCoordinateSystem = ucs
+        Assert.Empty(Elements(session.Run("ttc_CreateTimber" & vbLf & "9 11" & vbLf & "0,0" & vbLf & "0,100" & vbLf & "500,0" & vbLf & vbLf,
+                                          Add, Sub(f) f.PromptAxisCheckBox.Checked = True, Ok)))
         Assert.Equal({"dialog left open"}, session.Messages)
+        Assert.Equal(ucs, session.Doc.Editor.CurrentUserCoordinateSystem)
+        Assert.Equal(1, CInt(session.FilediaAtRead.Last()))
     End Sub
 
     <Fact>
