@@ -102,6 +102,7 @@ Partial Class TimberCreationForm
         '
         Me.StyleComboBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.StyleComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.StyleComboBox.FormattingEnabled = True
         Me.StyleComboBox.Location = New System.Drawing.Point(10, 37)
         Me.StyleComboBox.Name = StringTable.GetEntry33()

@@ -11,7 +11,8 @@ Partial Public Class TimberCreationForm
     ''' <summary>
     ''' Style ObjectIds, in the same order as the StyleComboBox items, so an item's index is also
     ''' its array index. Load fills the last slot and then grows the array by one, so it always ends
-    ''' with one unused slot. StyleComboBox must stay unsorted or the indices stop matching.
+    ''' with one unused slot. StyleComboBox must stay an unsorted drop-down list, or the indices
+    ''' stop matching.
     ''' </summary>
     Private ar_ObjectId(0) As ObjectId
 
@@ -272,7 +273,7 @@ Partial Public Class TimberCreationForm
                             If SelectionState.BooleanInheritLayer = True Then
                                 acMassElem.Layer = acPoly.Layer
                             Else
-                                acMassElem.Layer = LayerComboBox.SelectedItem
+                                acMassElem.Layer = LayerComboBox.Text
                             End If
 
                             ' Rotating by +angle about the same pivot undoes the alignment

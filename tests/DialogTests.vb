@@ -12,6 +12,11 @@ Public Class DialogTests
     Private Shared ReadOnly Ok As Action(Of TimberCreationForm) = Sub(f) f.OkButton.PerformClick()
     Private Shared ReadOnly Close As Action(Of TimberCreationForm) = Sub(f) f.CloseButton.PerformClick()
 
+    ''' <summary>Types the text into the combo box's edit box, as a user would.</summary>
+    Private Shared Sub TypeInto(box As ComboBox, text As String)
+        CType(GetType(ComboBox).GetField("textbox_ctrl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box), Control).Text = text
+    End Sub
+
     Private Shared Function Elements(listing As String) As String()
         Return listing.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.Contains("MassElement")).ToArray()
     End Function
@@ -60,7 +65,8 @@ Public Class DialogTests
                                   Add,
                                   Sub(f)
                                       f.StyleComboBox.SelectedIndex = 1
-                                      f.LayerComboBox.Text = "Timber"
+                                      f.StyleComboBox.Text = "Maple"
+                                      TypeInto(f.LayerComboBox, "Timber")
                                       f.ExtrusionDepthTextBox.Text = "150"
                                       f.Erase2DCheckBox.Checked = False
                                   End Sub,
