@@ -13,7 +13,7 @@ Public Module SelectionState
     Public PolyCount As Integer
     Public BooleanPromptAxis As Boolean
     Public BooleanAdditionalProperties As Boolean
-    Public BooleanKeep2DObjects As Boolean
+    Public BooleanErase2DObjects As Boolean
     Public BooleanInheritLayer As Boolean
     Public DoubleExtrusionDepth As Double
 End Module

@@ -48,7 +48,7 @@ Partial Public Class TimberCreationForm
         'get Inputs from user
         SelectionState.BooleanPromptAxis = PromptAxisCheckBox.Checked
         SelectionState.BooleanAdditionalProperties = AddPropSetCheckBox.Checked
-        SelectionState.BooleanKeep2DObjects = Erase2DCheckBox.Checked
+        SelectionState.BooleanErase2DObjects = Erase2DCheckBox.Checked
         SelectionState.BooleanInheritLayer = InheritLayerCheckBox.Checked
         If Double.TryParse(ExtrusionDepthTextBox.Text,
                            SelectionState.DoubleExtrusionDepth) Then
@@ -347,9 +347,7 @@ Partial Public Class TimberCreationForm
                                 acPoly.TransformBy(RotationMatrix)
                             End If
 
-                            ' This flag comes from Erase2DCheckBox, so True means the profile is
-                            ' erased.
-                            If SelectionState.BooleanKeep2DObjects = True Then
+                            If SelectionState.BooleanErase2DObjects = True Then
                                 acPoly.Erase()
                             End If
 
