@@ -6,9 +6,9 @@ Imports Autodesk.AutoCAD.EditorInput
 ''' </summary>
 Public Module SelectionState
     ''' <summary>The last selection; it starts as the implied one, which is not OK while nothing is selected.</summary>
-    Public DimSelectedResult As PromptSelectionResult =
+    Public SelectionResult As PromptSelectionResult =
         Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.SelectImplied()
-    Public DimObjectCount As Integer
+    Public ObjectCount As Integer
     ''' <summary>Closed profiles processed in this session, for the demo limit.</summary>
     Public PolyCount As Integer
     Public BooleanPromptAxis As Boolean

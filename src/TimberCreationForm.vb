@@ -22,23 +22,23 @@ Partial Public Class TimberCreationForm
         Dim aucTypeValue(0) As TypedValue
         aucTypeValue(0) = New TypedValue(DxfCode.Start, "LWPOLYLINE")
         Dim sfFilter As New SelectionFilter(aucTypeValue)
-        SelectionState.DimSelectedResult = ed.SelectImplied
+        SelectionState.SelectionResult = ed.SelectImplied
         Dim oSelectopts = New PromptSelectionOptions()
         oSelectopts.MessageForAdding = "Add objects"
-        SelectionState.DimSelectedResult = ed.GetSelection(oSelectopts, sfFilter)
+        SelectionState.SelectionResult = ed.GetSelection(oSelectopts, sfFilter)
         ' The count is kept in SelectionState so that the Load handler can show it again when the
         ' dialog is reopened.
-        If SelectionState.DimSelectedResult.Status = PromptStatus.OK Then
-            SelectionState.DimObjectCount = SelectionState.DimSelectedResult.Value.Count
+        If SelectionState.SelectionResult.Status = PromptStatus.OK Then
+            SelectionState.ObjectCount = SelectionState.SelectionResult.Value.Count
         Else
-            SelectionState.DimObjectCount = 0
+            SelectionState.ObjectCount = 0
         End If
-        If SelectionState.DimObjectCount = 0 Then
+        If SelectionState.ObjectCount = 0 Then
             ObjectsSelectedLabel.Text = "No objects selected."
-        ElseIf SelectionState.DimObjectCount = 1 Then
+        ElseIf SelectionState.ObjectCount = 1 Then
             ObjectsSelectedLabel.Text = "1 object selected."
         Else
-            ObjectsSelectedLabel.Text = SelectionState.DimObjectCount.ToString _
+            ObjectsSelectedLabel.Text = SelectionState.ObjectCount.ToString _
             & " objects selected."
         End If
     End Sub
@@ -74,7 +74,7 @@ Partial Public Class TimberCreationForm
         '|Check whether objects are selected or not
 
         Dim angle As Double
-        If SelectionState.DimSelectedResult.Status <> PromptStatus.OK Then
+        If SelectionState.SelectionResult.Status <> PromptStatus.OK Then
             Dim ersMsg = "No 2D Profile Objects selected."
             MessageBox.Show(ersMsg)
         Else
@@ -82,7 +82,7 @@ Partial Public Class TimberCreationForm
             Dim acTrans As Transaction =
                    oTargetDoc.TransactionManager.StartTransaction()
             Try
-                Dim oaIds() As ObjectId = SelectionState.DimSelectedResult.Value.GetObjectIds()
+                Dim oaIds() As ObjectId = SelectionState.SelectionResult.Value.GetObjectIds()
                 For Each oId As ObjectId In oaIds
                     Dim oObj As Entity = acTrans.GetObject(oId, OpenMode.ForWrite)
                     If TypeOf oObj Is Polyline Then
@@ -439,12 +439,12 @@ Partial Public Class TimberCreationForm
             RegisterButton.Visible = True
         End If
 
-        If SelectionState.DimObjectCount = 0 Then
+        If SelectionState.ObjectCount = 0 Then
             ObjectsSelectedLabel.Text = "No objects selected."
-        ElseIf SelectionState.DimObjectCount = 1 Then
+        ElseIf SelectionState.ObjectCount = 1 Then
             ObjectsSelectedLabel.Text = "1 object selected."
         Else
-            ObjectsSelectedLabel.Text = SelectionState.DimObjectCount.ToString _
+            ObjectsSelectedLabel.Text = SelectionState.ObjectCount.ToString _
             & " objects selected."
         End If
 

@@ -22,8 +22,8 @@ Friend Class Session
     ''' <summary>A new session of the plug-in, apart so that SelectionState starts only once a document is open.</summary>
     <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Private Sub StartSession()
-        SelectionState.DimSelectedResult = Doc.Editor.SelectImplied()
-        SelectionState.DimObjectCount = 0
+        SelectionState.SelectionResult = Doc.Editor.SelectImplied()
+        SelectionState.ObjectCount = 0
         SelectionState.PolyCount = 0
         Global.TimberTool.My.MySettings.Default.Reset()
     End Sub
