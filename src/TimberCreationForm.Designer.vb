@@ -30,12 +30,12 @@ Partial Class TimberCreationForm
         Me.LayerLabel = New System.Windows.Forms.Label()
         Me.StyleComboBox = New System.Windows.Forms.ComboBox()
         Me.StyleLabel = New System.Windows.Forms.Label()
-        Me.LayerGroup = New System.Windows.Forms.GroupBox()
+        Me.ObjectsGroup = New System.Windows.Forms.GroupBox()
         Me.ObjectsSelectedLabel = New System.Windows.Forms.Label()
         Me.AddButton = New System.Windows.Forms.Button()
         Me.OptionsGroup = New System.Windows.Forms.GroupBox()
         Me.PromptAxisCheckBox = New System.Windows.Forms.CheckBox()
-        Me.ActionsGroup = New System.Windows.Forms.GroupBox()
+        Me.ExtrusionDepthGroup = New System.Windows.Forms.GroupBox()
         Me.UnitLabel = New System.Windows.Forms.Label()
         Me.ExtrusionDepthTextBox = New System.Windows.Forms.TextBox()
         Me.AddPropSetCheckBox = New System.Windows.Forms.CheckBox()
@@ -45,9 +45,9 @@ Partial Class TimberCreationForm
         Me.CloseButton = New System.Windows.Forms.Button()
         Me.RegisterButton = New System.Windows.Forms.Button()
         Me.SelectionGroup.SuspendLayout()
-        Me.LayerGroup.SuspendLayout()
+        Me.ObjectsGroup.SuspendLayout()
         Me.OptionsGroup.SuspendLayout()
-        Me.ActionsGroup.SuspendLayout()
+        Me.ExtrusionDepthGroup.SuspendLayout()
         Me.SuspendLayout()
         '
         'SelectionGroup
@@ -118,17 +118,17 @@ Partial Class TimberCreationForm
         Me.StyleLabel.TabIndex = 0
         Me.StyleLabel.Text = StringTable.GetEntry35()
         '
-        'LayerGroup
+        'ObjectsGroup
         '
-        Me.LayerGroup.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.LayerGroup.Controls.Add(Me.ObjectsSelectedLabel)
-        Me.LayerGroup.Controls.Add(Me.AddButton)
-        Me.LayerGroup.Location = New System.Drawing.Point(215, 12)
-        Me.LayerGroup.Name = StringTable.GetEntry36()
-        Me.LayerGroup.Size = New System.Drawing.Size(197, 135)
-        Me.LayerGroup.TabIndex = 1
-        Me.LayerGroup.TabStop = False
-        Me.LayerGroup.Text = StringTable.GetEntry37()
+        Me.ObjectsGroup.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ObjectsGroup.Controls.Add(Me.ObjectsSelectedLabel)
+        Me.ObjectsGroup.Controls.Add(Me.AddButton)
+        Me.ObjectsGroup.Location = New System.Drawing.Point(215, 12)
+        Me.ObjectsGroup.Name = StringTable.GetEntry36()
+        Me.ObjectsGroup.Size = New System.Drawing.Size(197, 135)
+        Me.ObjectsGroup.TabIndex = 1
+        Me.ObjectsGroup.TabStop = False
+        Me.ObjectsGroup.Text = StringTable.GetEntry37()
         '
         'ObjectsSelectedLabel
         '
@@ -172,19 +172,19 @@ Partial Class TimberCreationForm
         Me.PromptAxisCheckBox.Text = StringTable.GetEntry44()
         Me.PromptAxisCheckBox.UseVisualStyleBackColor = True
         '
-        'ActionsGroup
+        'ExtrusionDepthGroup
         '
-        Me.ActionsGroup.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.ExtrusionDepthGroup.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.ActionsGroup.Controls.Add(Me.UnitLabel)
-        Me.ActionsGroup.Controls.Add(Me.ExtrusionDepthTextBox)
-        Me.ActionsGroup.Location = New System.Drawing.Point(12, 153)
-        Me.ActionsGroup.Name = StringTable.GetEntry45()
-        Me.ActionsGroup.Size = New System.Drawing.Size(197, 68)
-        Me.ActionsGroup.TabIndex = 2
-        Me.ActionsGroup.TabStop = False
-        Me.ActionsGroup.Text = StringTable.GetEntry46()
+        Me.ExtrusionDepthGroup.Controls.Add(Me.UnitLabel)
+        Me.ExtrusionDepthGroup.Controls.Add(Me.ExtrusionDepthTextBox)
+        Me.ExtrusionDepthGroup.Location = New System.Drawing.Point(12, 153)
+        Me.ExtrusionDepthGroup.Name = StringTable.GetEntry45()
+        Me.ExtrusionDepthGroup.Size = New System.Drawing.Size(197, 68)
+        Me.ExtrusionDepthGroup.TabIndex = 2
+        Me.ExtrusionDepthGroup.TabStop = False
+        Me.ExtrusionDepthGroup.Text = StringTable.GetEntry46()
         '
         'UnitLabel
         '
@@ -279,8 +279,8 @@ Partial Class TimberCreationForm
         Me.Controls.Add(Me.Erase2DCheckBox)
         Me.Controls.Add(Me.AddPropSetCheckBox)
         Me.Controls.Add(Me.OptionsGroup)
-        Me.Controls.Add(Me.ActionsGroup)
-        Me.Controls.Add(Me.LayerGroup)
+        Me.Controls.Add(Me.ExtrusionDepthGroup)
+        Me.Controls.Add(Me.ObjectsGroup)
         Me.Controls.Add(Me.SelectionGroup)
         Me.MaximizeBox = False
         Me.MaximumSize = New System.Drawing.Size(600, 400)
@@ -294,18 +294,18 @@ Partial Class TimberCreationForm
         Me.Text = StringTable.GetEntry63()
         Me.SelectionGroup.ResumeLayout(False)
         Me.SelectionGroup.PerformLayout()
-        Me.LayerGroup.ResumeLayout(False)
-        Me.LayerGroup.PerformLayout()
+        Me.ObjectsGroup.ResumeLayout(False)
+        Me.ObjectsGroup.PerformLayout()
         Me.OptionsGroup.ResumeLayout(False)
-        Me.ActionsGroup.ResumeLayout(False)
-        Me.ActionsGroup.PerformLayout()
+        Me.ExtrusionDepthGroup.ResumeLayout(False)
+        Me.ExtrusionDepthGroup.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
 
     Friend WithEvents SelectionGroup As Windows.Forms.GroupBox
-    Friend WithEvents LayerGroup As Windows.Forms.GroupBox
+    Friend WithEvents ObjectsGroup As Windows.Forms.GroupBox
     Friend WithEvents LayerComboBox As Windows.Forms.ComboBox
     Friend WithEvents LayerLabel As Windows.Forms.Label
     Friend WithEvents StyleComboBox As Windows.Forms.ComboBox
@@ -313,7 +313,7 @@ Partial Class TimberCreationForm
     Friend WithEvents ObjectsSelectedLabel As Windows.Forms.Label
     Friend WithEvents AddButton As Windows.Forms.Button
     Friend WithEvents OptionsGroup As Windows.Forms.GroupBox
-    Friend WithEvents ActionsGroup As Windows.Forms.GroupBox
+    Friend WithEvents ExtrusionDepthGroup As Windows.Forms.GroupBox
     Friend WithEvents PromptAxisCheckBox As Windows.Forms.CheckBox
     Friend WithEvents UnitLabel As Windows.Forms.Label
     Friend WithEvents ExtrusionDepthTextBox As Windows.Forms.TextBox
