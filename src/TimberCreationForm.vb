@@ -75,8 +75,7 @@ Partial Public Class TimberCreationForm
 
         Dim angle As Double
         If SelectionState.SelectionResult.Status <> PromptStatus.OK Then
-            Dim ersMsg = "No 2D Profile Objects selected."
-            MessageBox.Show(ersMsg)
+            MessageBox.Show("No 2D Profile Objects selected.")
         Else
             Dim sColl As ObjectIdCollection = New ObjectIdCollection()
             Dim acTrans As Transaction =
@@ -236,14 +235,10 @@ Partial Public Class TimberCreationForm
                             Dim PointMin As Point3d = acPoly.GeometricExtents.MinPoint
                             Dim CenterInsertX As Double = (PointMax.X - PointMin.X) / 2 _
                             + PointMin.X
-                            Dim PointMaxY As Point3d = acPoly.GeometricExtents.MaxPoint
-                            Dim PointMinY As Point3d = acPoly.GeometricExtents.MinPoint
-                            Dim CenterInsertY As Double = (PointMaxY.Y - PointMinY.Y) / 2 _
-                            + PointMinY.Y
-                            Dim PointMaxZ As Point3d = acPoly.GeometricExtents.MaxPoint
-                            Dim PointMinZ As Point3d = acPoly.GeometricExtents.MinPoint
-                            Dim CenterInsertZ As Double = (PointMaxZ.Z - PointMinZ.Z) / 2 _
-                            + PointMinZ.Z
+                            Dim CenterInsertY As Double = (PointMax.Y - PointMin.Y) / 2 _
+                            + PointMin.Y
+                            Dim CenterInsertZ As Double = (PointMax.Z - PointMin.Z) / 2 _
+                            + PointMin.Z
 
                             ' Centre of the extents box of the rotated profile. Example: min
                             ' (0,0,0) and max (200,50,0) give (100,25,0).
@@ -299,7 +294,7 @@ Partial Public Class TimberCreationForm
 
                             ' The element must be in the database and the transaction before its
                             ' Id is collected or property sets are attached.
-                            AddToDbAndTransaction(CType(acMassElem, Entity), db, BlockTableRecord.ModelSpace, acTrans)
+                            AddToDbAndTransaction(acMassElem, db, BlockTableRecord.ModelSpace, acTrans)
 
                             sColl.Add(acMassElem.Id)
 
