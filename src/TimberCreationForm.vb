@@ -383,28 +383,26 @@ Partial Public Class TimberCreationForm
     'Function to calculate angle with positive value from 0 to 2 Pi
     Private Function angleFrom2Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
         Dim Angle As Double
-        ' 4·atan(1) equals π.
-        Dim myPi As Double = 4 * Math.Atan(1)
         If x2 = x1 Then
             If y1 > y2 Then
-                Angle = myPi * 3 / 2
+                Angle = Math.PI * 3 / 2
             Else
-                Angle = myPi / 2
+                Angle = Math.PI / 2
             End If
         ElseIf y2 = y1 Then
             If x1 > x2 Then
-                Angle = myPi
+                Angle = Math.PI
             Else
                 Angle = 0
             End If
         Else
             Angle = Math.Atan((y2 - y1) / (x2 - x1))
             If x2 - x1 < 0 And y2 - y1 > 0 Then
-                Angle = Angle + myPi
+                Angle = Angle + Math.PI
             ElseIf x2 - x1 < 0 And y2 - y1 < 0 Then
-                Angle = Angle + myPi
+                Angle = Angle + Math.PI
             ElseIf x2 - x1 > 0 And y2 - y1 < 0 Then
-                Angle = Angle + myPi * 2
+                Angle = Angle + Math.PI * 2
             End If
         End If
         Return Angle
