@@ -354,9 +354,9 @@ Partial Public Class TimberCreationForm
                 Next
                 ' With no elements created, the array is declared with an upper bound of -1 and so
                 ' is empty. Otherwise the new elements are left selected.
-                Dim aarr(sColl.Count - 1) As ObjectId
-                sColl.CopyTo(aarr, 0)
-                ed.SetImpliedSelection(aarr)
+                Dim newElementIds(sColl.Count - 1) As ObjectId
+                sColl.CopyTo(newElementIds, 0)
+                ed.SetImpliedSelection(newElementIds)
                 acTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ed.WriteMessage(ex.Message)
